@@ -5,7 +5,7 @@ Public Class LightAudioPlayer
 
     Private Declare Function mciSendString Lib "winmm.dll" Alias "mciSendStringA" _
         (ByVal lpstrCommand As String, _
-         ByVal lpstrReturnString As String, _
+         <MarshalAs(UnmanagedType.LPStr)> ByVal lpstrReturnString As String, _
          ByVal uReturnLength As Integer, _
          ByVal hwndCallback As Integer) As Integer
     Private Declare Function ShellExecute Lib "shell32.dll" _
@@ -46,6 +46,8 @@ Public Class LightAudioPlayer
     Private Sub 終了ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 終了ToolStripMenuItem.Click
         ' Hiding the icon first keeps it from lingering in the notification area after exit.
         NotifyIcon1.Visible = False
+        ' Mono's Application.Exit raises Closing too, whose handler would cancel the exit.
+        RemoveHandler Me.Closing, AddressOf Form1_Closong
         Application.Exit()
         mciSendString("close audiofile", Nothing, 0, 0)
     End Sub
