@@ -1,8 +1,8 @@
 /* Stand-in for Windows' winmm.dll (MCI), built as libwinmm.so, which Mono loads for the
  * form's Declare of mciSendStringA. It runs the MCI string commands that the form sends:
  * open "PATH" alias NAME, play NAME, pause NAME, stop NAME and close NAME. The sound card is
- * not rebuilt: ffmpeg decodes the file in real time (-re) and writes what plays to the WAV
- * file that WINMM_OUT names, /tmp/winmm-out.wav by default. */
+ * not rebuilt: ffmpeg decodes the file, paced to real time by its arealtime filter, and
+ * writes what plays to the WAV file that WINMM_OUT names, /tmp/winmm-out.wav by default. */
 #include <signal.h>
 #include <spawn.h>
 #include <stdio.h>
