@@ -33,7 +33,7 @@ Public Class LightAudioPlayer
     ''' If the command line is exactly /OPEN, in any letter case, playback of the open file
     ''' restarts.
     ''' </summary>
-    Private Sub Form1_Closong(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub LightAudioPlayer_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         e.Cancel = True
         Me.Visible = False
         Dim CmdLineparam As String = Command()
@@ -47,7 +47,7 @@ Public Class LightAudioPlayer
         ' Hiding the icon first keeps it from lingering in the notification area after exit.
         NotifyIcon1.Visible = False
         ' Mono's Application.Exit raises Closing too, whose handler would cancel the exit.
-        RemoveHandler Me.Closing, AddressOf Form1_Closong
+        RemoveHandler Me.Closing, AddressOf LightAudioPlayer_Closing
         Application.Exit()
         mciSendString("close audiofile", Nothing, 0, 0)
     End Sub
