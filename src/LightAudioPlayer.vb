@@ -36,8 +36,7 @@ Public Class LightAudioPlayer
     Private Sub LightAudioPlayer_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         e.Cancel = True
         Me.Visible = False
-        Dim CmdLineparam As String = Command()
-        If UCase(CmdLineparam) = "/OPEN" Then
+        If UCase(Command()) = "/OPEN" Then
             mciSendString("play audiofile", Nothing, 0, 0)
         End If
 
